@@ -496,7 +496,7 @@ Public Class AutoUpdater
             CommandLineParameters = CommandLineParameters & $" ""SeatInformation.VersionName={EscapeArgumentValue(ResourceDownloadModel.SelectedSeat.VersionName)}"""
             CommandLineParameters = CommandLineParameters & $" ""SeatInformation.AppTypeName={EscapeArgumentValue(ResourceDownloadModel.SelectedSeat.AppTypeName)}"""
 
-            Dim MilerelLauncherParameters As Diagnostics.ProcessStartInfo = New Diagnostics.ProcessStartInfo(MilerelApplicationPath, CommandLineParameters)
+            Dim MilerelLauncherParameters As System.Diagnostics.ProcessStartInfo = New System.Diagnostics.ProcessStartInfo(MilerelApplicationPath, CommandLineParameters)
             MilerelLauncherParameters.ErrorDialog = False
 
             ' This is the full environment/version path set in OnEnvironmentSelected, not the root
