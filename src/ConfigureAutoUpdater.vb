@@ -275,7 +275,7 @@ Public Class ConfigureAutoUpdater
             txtMailFrom.DataBindings.Add("Text", _AutoUpdaterConfiguration, "DiagnosticsMailFROM")
             txtMailTo.DataBindings.Add("Text", _AutoUpdaterConfiguration, "DiagnosticsMailTO")
             txtMailCC.DataBindings.Add("Text", _AutoUpdaterConfiguration, "DiagnosticsMailCC")
-            txtDownloadRootPath.DataBindings.Add("Text", _AutoUpdaterConfiguration, "InstallPathRoot")
+            txtDownloadRootPath.DataBindings.Add("Text", _AutoUpdaterConfiguration, "InstallPathRoot", False, DataSourceUpdateMode.OnPropertyChanged)
             txtProductBrandingURL.DataBindings.Add("Text", _AutoUpdaterConfiguration, "ProductBrandingURL")
             ' The control accepts only 1 to 60 seconds, as set in the designer.
             numImageDisplayTime.DataBindings.Add("Value", _AutoUpdaterConfiguration, "ProductBrandingImageDisplayTime")

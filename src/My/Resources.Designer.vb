@@ -10,7 +10,7 @@ Namespace My.Resources
         Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If _ResourceManager Is Nothing Then
-                    _ResourceManager = New Global.System.Resources.ResourceManager("Milerel.My.Resources", GetType(Resources).Assembly)
+                    _ResourceManager = New Global.System.Resources.ResourceManager("Milerel.Resources", GetType(Resources).Assembly)
                 End If
                 Return _ResourceManager
             End Get

@@ -87,17 +87,24 @@ Namespace Messaging.ClientSideImplementation
                         Dim service As IMessagingService = DirectCast(Activator.GetObject(GetType(IMessagingService), Me._Uri), IMessagingService)
                         provider.Response = service.Process(message)
                     Catch ex As Exception
-                        provider.Exception = ex
-                        ' The socket failure is what callers tell a refused or unknown server by.
-                        Dim inner As Exception = ex
-                        While inner IsNot Nothing
-                            If TypeOf inner Is SocketException Then provider.Exception = inner
-                            inner = inner.InnerException
-                        End While
+                        ' Mono's remoting hides why the connection failed, and callers tell a
+                        ' refused or unknown server by the socket failure: a direct connection tells.
+                        provider.Exception = If(Me.ConnectionFailure(), ex)
                     End Try
                     responseHandler.HandleResponse(message, provider)
                 End Sub)
         End Sub
+
+        Private Function ConnectionFailure() As Exception
+            Dim address As New Uri(Me._Uri)
+            Try
+                Using client As New TcpClient(address.Host, address.Port)
+                End Using
+                Return Nothing
+            Catch ex As SocketException
+                Return ex
+            End Try
+        End Function
 
         Private Class ResponseProvider
             Implements IMessageProvider
