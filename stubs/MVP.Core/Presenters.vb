@@ -2,19 +2,19 @@
 ' from the MVP.Core framework that can't be had.
 
 ''' <summary>
-''' Keeps a control's text in step with a value model, whichever of the two is set first.
+''' Keeps a control in step with a value model, whichever of the two is set first.
 ''' </summary>
-Public Class ElementalControlTextPresenter
-    Private _View As Control
+Public MustInherit Class ControlValuePresenter(Of TView As Control)
+    Private _View As TView
     Private _Model As IValueModel
 
-    Public Property View As Control
+    Public Overridable Property View As TView
         Get
             Return Me._View
         End Get
-        Set(value As Control)
+        Set(value As TView)
             Me._View = value
-            Me.ShowValue()
+            Me.OnModelValueChanged(Me._Model)
         End Set
     End Property
 
@@ -25,64 +25,56 @@ Public Class ElementalControlTextPresenter
         Set(value As IValueModel)
             Me._Model = value
             value.ValueChanged.Add(Me, "OnModelValueChanged")
-            Me.ShowValue()
+            Me.OnModelValueChanged(value)
         End Set
     End Property
 
     Public Sub OnModelValueChanged(model As IValueModel)
-        Me.ShowValue()
+        If Me._View IsNot Nothing AndAlso Me._Model IsNot Nothing Then Me.ShowValue(Me._View, Me._Model.Value)
     End Sub
 
-    Private Sub ShowValue()
-        If Me._View IsNot Nothing AndAlso Me._Model IsNot Nothing Then Me._View.Text = Convert.ToString(Me._Model.Value)
+    Protected MustOverride Sub ShowValue(view As TView, value As Object)
+End Class
+
+''' <summary>
+''' The control's text follows the model's value.
+''' </summary>
+Public Class ElementalControlTextPresenter
+    Inherits ControlValuePresenter(Of Control)
+
+    Protected Overrides Sub ShowValue(view As Control, value As Object)
+        view.Text = Convert.ToString(value)
     End Sub
 End Class
 
 ''' <summary>
-''' Keeps a combo box of ComboBoxItem and a value model in step: choosing an item sets the model to
-''' its value, and setting the model selects the item with that value.
+''' For a combo box of ComboBoxItem: choosing an item sets the model to its value, and setting the
+''' model selects the item with that value.
 ''' </summary>
 Public Class ComboBoxValuePresenter
-    Private WithEvents _View As ComboBox
-    Private _Model As IValueModel
+    Inherits ControlValuePresenter(Of ComboBox)
 
-    Public Property View As ComboBox
+    Public Overrides Property View As ComboBox
         Get
-            Return Me._View
+            Return MyBase.View
         End Get
         Set(value As ComboBox)
-            Me._View = value
-            Me.ShowValue()
+            MyBase.View = value
+            AddHandler value.SelectedIndexChanged, AddressOf Me.ViewSelectedIndexChanged
         End Set
     End Property
 
-    Public Property Model As IValueModel
-        Get
-            Return Me._Model
-        End Get
-        Set(value As IValueModel)
-            Me._Model = value
-            value.ValueChanged.Add(Me, "OnModelValueChanged")
-            Me.ShowValue()
-        End Set
-    End Property
-
-    Public Sub OnModelValueChanged(model As IValueModel)
-        Me.ShowValue()
-    End Sub
-
-    Private Sub ShowValue()
-        If Me._View Is Nothing OrElse Me._Model Is Nothing Then Return
+    Protected Overrides Sub ShowValue(view As ComboBox, value As Object)
         Dim index As Integer = -1
-        For i As Integer = 0 To Me._View.Items.Count - 1
-            If Object.Equals(CType(Me._View.Items(i), ComboBoxItem).Value, Me._Model.Value) Then index = i
+        For i As Integer = 0 To view.Items.Count - 1
+            If Object.Equals(CType(view.Items(i), ComboBoxItem).Value, value) Then index = i
         Next
-        If Me._View.SelectedIndex <> index Then Me._View.SelectedIndex = index
+        If view.SelectedIndex <> index Then view.SelectedIndex = index
     End Sub
 
-    Private Sub ViewSelectedIndexChanged(sender As Object, e As EventArgs) Handles _View.SelectedIndexChanged
-        If Me._Model IsNot Nothing AndAlso Me._View.SelectedItem IsNot Nothing Then
-            Me._Model.Value = CType(Me._View.SelectedItem, ComboBoxItem).Value
+    Private Sub ViewSelectedIndexChanged(sender As Object, e As EventArgs)
+        If Me.Model IsNot Nothing AndAlso Me.View.SelectedItem IsNot Nothing Then
+            Me.Model.Value = CType(Me.View.SelectedItem, ComboBoxItem).Value
         End If
     End Sub
 End Class

@@ -133,6 +133,7 @@ Public Class ConfigurationTests
         Dim saved As String = File.ReadAllText("Milerel.exe.config")
         Assert.Contains("key=""Diagnostics.MailTo"" value=""support@example.test""", saved)
         Assert.Contains("key=""InstallPathRoot"" value=""/srv/milerel""", saved)
+        Assert.DoesNotContain("Diagnostics.MailFrom", saved)
     End Sub
 
     <Fact>

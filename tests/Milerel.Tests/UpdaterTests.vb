@@ -57,10 +57,11 @@ Public Class UpdaterTests
     End Function
 
     ''' <summary>
-    ''' The names of the files that the server sent since that line of its output.
+    ''' The names of the files that the last updater window asked the server for.
     ''' </summary>
-    Private Shared Function Fetched(server As StandInServer, since As Integer) As String()
-        Return server.Output.Skip(since).Where(Function(line) line.StartsWith("  ")).SelectMany(Function(line) line.Trim().Split({", "}, StringSplitOptions.None)).OrderBy(Function(name) name, StringComparer.Ordinal).ToArray()
+    Private Shared Function Fetched() As String()
+        Dim updater As AutoUpdater = DirectCast(MVP.Core.MVPEvent.MainForm, AutoUpdater)
+        Return DirectCast(updater.ResourceDownloadModel.ResourceNames.Value, String()).OrderBy(Function(name) name, StringComparer.Ordinal).ToArray()
     End Function
 
     Private Shared Sub AssertSameFiles(expectedFolder As String, actualFolder As String)
@@ -152,11 +153,14 @@ Public Class UpdaterTests
 
             File.WriteAllText(Path.Combine(folder, "Release.txt"), "changed here")
             File.Delete(Path.Combine(folder, "bin", "Settings.txt"))
-            Dim since As Integer = server.Output.Length
             Me.RunUpdater(server)
 
-            Assert.Equal({"Release.txt", "bin/Settings.txt"}, Fetched(server, since))
+            Assert.Equal({"Release.txt", "bin/Settings.txt"}, Fetched())
             AssertSameFiles(Path.Combine(data, "Production", "7.1.0"), folder)
+
+            Me.RunUpdater(server)
+
+            Assert.Empty(Fetched())
         End Using
     End Sub
 
@@ -164,20 +168,17 @@ Public Class UpdaterTests
     Public Sub CleanGetFetchesEveryFileAgain()
         Using server As New StandInServer(Me.SingleReleaseData())
             Me.RunUpdater(server)
-            Dim since As Integer = server.Output.Length
 
             Me.RunUpdater(server, "/cleanget")
 
-            Assert.Equal({"Release.txt", "bin/Data.bin", "bin/Settings.txt"}, Fetched(server, since))
+            Assert.Equal({"Release.txt", "bin/Data.bin", "bin/Settings.txt"}, Fetched())
         End Using
     End Sub
 
     <Fact>
     Public Sub DownloadAllFilesBoxFetchesEveryFileAgain()
         Using server As New StandInServer(Me.ExampleData)
-            Dim since As Integer = 0
             For Each downloadAll As Boolean In {False, True}
-                since = server.Output.Length
                 Ui.WhenShown(Of AutoUpdater)(
                     Sub(updater)
                         Ui.WaitUntil(Function() TypeOf updater.CurrentControl Is SelectEnvironmentPanel)
@@ -192,7 +193,7 @@ Public Class UpdaterTests
                 Ui.WaitUntil(Function() File.Exists(Me._Launched))
             Next
 
-            Assert.Equal({"Release.txt", "bin/Settings.txt"}, Fetched(server, since))
+            Assert.Equal({"Release.txt", "bin/Settings.txt"}, Fetched())
         End Using
     End Sub
 
@@ -203,7 +204,7 @@ Public Class UpdaterTests
         Using server As New StandInServer(data)
             Dim folder As String = Me.RunUpdater(server)(0)
 
-            Assert.Equal(3, server.Output.Count(Function(line) line.EndsWith("DownloadResourceRequest")))
+            Ui.WaitUntil(Function() server.Output.Count(Function(line) line.EndsWith("DownloadResourceRequest")) = 3, 5000)
             AssertSameFiles(Path.Combine(data, "Production", "7.1.0"), folder)
         End Using
     End Sub
