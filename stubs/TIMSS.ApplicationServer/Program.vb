@@ -2,7 +2,6 @@
 ' "TIMSS.ApplicationServer.exe <port> <data folder>", it serves MessagingService.rem on 127.0.0.1
 ' at that port until stopped, and answers the updater's three requests from the data folder:
 ' <data folder>/Installation.xml, and the release files under <data folder>/<environment>/<version>/.
-Imports System.Collections.Generic
 Imports System.Runtime.Remoting
 Imports System.Runtime.Remoting.Channels
 Imports System.Runtime.Remoting.Channels.Tcp
