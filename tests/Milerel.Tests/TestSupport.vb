@@ -22,10 +22,12 @@ Public NotInheritable Class StandInServer
     Public Sub New(dataFolder As String)
         Me.Port = FreePort()
         Dim server As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TIMSS.ApplicationServer.exe")
-        Dim startInfo As New ProcessStartInfo("mono", $"""{server}"" {Me.Port} ""{dataFolder}""") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim startInfo As New ProcessStartInfo("mono", $"""{server}"" {Me.Port} ""{dataFolder}""") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
         Me._Process = Process.Start(startInfo)
-        AddHandler Me._Process.OutputDataReceived, Sub(sender, e) If e.Data IsNot Nothing Then SyncLock Me._Output : Me._Output.Add(e.Data) : End SyncLock
+        AddHandler Me._Process.OutputDataReceived, AddressOf Me.OnOutput
+        AddHandler Me._Process.ErrorDataReceived, AddressOf Me.OnOutput
         Me._Process.BeginOutputReadLine()
+        Me._Process.BeginErrorReadLine()
         Ui.WaitUntil(Function() Me.Output.Any(Function(line) line.StartsWith("Serving")), 20000)
     End Sub
 
@@ -48,7 +50,7 @@ Public NotInheritable Class StandInServer
     End Property
 
     ''' <summary>
-    ''' What the server has printed: a line a request, and the names each download asked for.
+    ''' What the server has printed: a line a request, the names each download asked for, and errors.
     ''' </summary>
     Public ReadOnly Property Output As String()
         Get
@@ -57,6 +59,10 @@ Public NotInheritable Class StandInServer
             End SyncLock
         End Get
     End Property
+
+    Private Sub OnOutput(sender As Object, e As DataReceivedEventArgs)
+        If e.Data IsNot Nothing Then SyncLock Me._Output : Me._Output.Add(e.Data) : End SyncLock
+    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If Not Me._Process.HasExited Then Me._Process.Kill()

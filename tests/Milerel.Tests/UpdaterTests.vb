@@ -262,7 +262,7 @@ Public Class UpdaterTests
             driver.RunMe()
             Ui.WaitUntil(Function() watcher.Completed)
 
-            Assert.Null(watcher.Failure)
+            Assert.True(watcher.Failure Is Nothing, $"{watcher.Failure}{vbLf}{String.Join(vbLf, server.Output)}")
             Assert.Equal("Platform 7.0.0.0".Length, CInt(driver.ResourceDownloadModel.CurrentlyDownloaded.Value))
         End Using
     End Sub
