@@ -66,16 +66,12 @@ Namespace Messaging.ClientSideImplementation
         Implements IMessageProcessor
 
         Private Shared ReadOnly _ChannelLock As New Object
-        Private Shared _ChannelRegistered As Boolean
         Private ReadOnly _Uri As String
 
         Public Sub New(uri As String)
             Me._Uri = uri
             SyncLock _ChannelLock
-                If Not _ChannelRegistered AndAlso ChannelServices.GetChannel("tcp") Is Nothing Then
-                    ChannelServices.RegisterChannel(New TcpClientChannel(), False)
-                End If
-                _ChannelRegistered = True
+                If ChannelServices.GetChannel("tcp") Is Nothing Then ChannelServices.RegisterChannel(New TcpClientChannel(), False)
             End SyncLock
         End Sub
 
