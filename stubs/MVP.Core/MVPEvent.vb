@@ -1,13 +1,31 @@
 ' Stand-in for MVP.Core.MVPEvent, from the MVP.Core framework that can't be had.
 Imports System.Reflection
 Imports System.Runtime.ExceptionServices
+Imports System.Threading
 
 ''' <summary>
 ''' An event whose handlers are public methods registered by name. Raise calls them in the order
 ''' registered; where MainForm is set and Raise runs on another thread, they run on its UI thread.
 ''' </summary>
 Public Class MVPEvent
+    Private Shared _MainForm As Form
+    Private Shared _MainFormThread As Thread
+    Private Shared _MainFormContext As SynchronizationContext
+
+    ''' <summary>
+    ''' Set on the form's own UI thread. Its thread is kept, since Mono's InvokeRequired answers
+    ''' False from other threads while the form is still loading.
+    ''' </summary>
     Public Shared Property MainForm As Form
+        Get
+            Return _MainForm
+        End Get
+        Set(value As Form)
+            _MainForm = value
+            _MainFormThread = Thread.CurrentThread
+            _MainFormContext = SynchronizationContext.Current
+        End Set
+    End Property
 
     Private ReadOnly _Handlers As New List(Of KeyValuePair(Of Object, MethodInfo))
 
@@ -20,9 +38,9 @@ Public Class MVPEvent
     End Sub
 
     Public Sub Raise(ParamArray args() As Object)
-        Dim form As Form = MainForm
-        If form IsNot Nothing AndAlso form.InvokeRequired Then
-            form.Invoke(New Action(Sub() Me.CallHandlers(args)))
+        Dim context As SynchronizationContext = _MainFormContext
+        If _MainForm IsNot Nothing AndAlso context IsNot Nothing AndAlso Thread.CurrentThread IsNot _MainFormThread Then
+            context.Send(Sub(state) Me.CallHandlers(args), Nothing)
         Else
             Me.CallHandlers(args)
         End If

@@ -31,14 +31,23 @@ Public NotInheritable Class StandInServer
         Ui.WaitUntil(Function() Me.Output.Any(Function(line) line.StartsWith("Serving")), 20000)
     End Sub
 
+    Private Shared ReadOnly _Ports As New Random()
+
     ''' <summary>
-    ''' A loopback port that nothing listens on.
+    ''' A loopback port that nothing listens on, below the range that outgoing connections take
+    ''' their own ports from, so that no connection to it ever meets itself.
     ''' </summary>
     Public Shared Function FreePort() As Integer
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        FreePort = CType(listener.LocalEndpoint, IPEndPoint).Port
-        listener.Stop()
+        While True
+            Dim listener As New TcpListener(IPAddress.Loopback, _Ports.Next(20000, 32000))
+            Try
+                listener.Start()
+                Return CType(listener.LocalEndpoint, IPEndPoint).Port
+            Catch ex As SocketException
+            Finally
+                listener.Stop()
+            End Try
+        End While
     End Function
 
     Public ReadOnly Property Port As Integer
