@@ -71,6 +71,7 @@ Imports TIMSS.Messaging.Delivery
                     'Create a Milerel AppServer
                     showAutoUpdater = False
                     Application.Run(New ConfigureAutoUpdater(ConfigureAutoUpdater.INITIAL_TAB.AppServers))
+                    _MilerelAppServers.Load()
                 End If
                 If _MilerelAppServers.Count = 1 Then
                     _ApplicationServerURI = _MilerelAppServers.Item(0).FullyQualifiedURI
@@ -90,6 +91,7 @@ Imports TIMSS.Messaging.Delivery
                         GlobalMessageDeliveryStrategyContainer.MessageProcessor = New SimpleMessageDeliveryStrategy(String.Concat(_ApplicationServerURI, "/", C_MESSAGINGSVC_URI_NAME))
                         Application.Run(New AutoUpdater(_Association, _ApplicationType, _ApplicationServerURI, _ShowDynamicProductBrandingImages, _CleanGet))
                     End If
+                    ChooseAppServerDialog.Dispose()
                 End If
             Else
                 ' A server given on the command line needs both the association and the

@@ -4,7 +4,7 @@ Option Strict On
 
 ''' <summary>
 ''' Dialog that edits the application server list and the auto-updater configuration on two tabs.
-''' One dirty flag covers both tabs.
+''' Each tab has its own dirty flag.
 ''' </summary>
 Public Class ConfigureAutoUpdater
     Private Const C_CONFIGURATION_FILENAME As String = "Milerel.exe.config"
@@ -35,6 +35,7 @@ Public Class ConfigureAutoUpdater
     Private _DataBindingSrc As BindingSource
 
     Private _DirtyFlag As Boolean
+    Private _ConfigurationDirtyFlag As Boolean
 
     Public Sub New()
         ' This call is required by the designer.
@@ -100,17 +101,18 @@ Public Class ConfigureAutoUpdater
         ' group's enabled state in step with the checkbox.
         ProductBrandingEnabledCheckboxCheckedChanged(Me, EventArgs.Empty)
 
-        ' Loading and binding can raise TextChanged, which sets the flag; a fresh dialog starts
-        ' clean.
+        ' Loading and binding can raise TextChanged, which sets the configuration flag; a fresh
+        ' dialog starts clean.
         _DirtyFlag = False
+        _ConfigurationDirtyFlag = False
     End Sub
 
     Private Sub DialogClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If _DirtyFlag Then
+        If _DirtyFlag OrElse _ConfigurationDirtyFlag Then
             Select Case MessageBox.Show("Save Changes?", "Milerel Auto-Updater Configuration", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
                 Case DialogResult.Yes
-                    ' The flag does not record which tab changed, so both are saved. The
-                    ' diagnostics save skips the configuration if it was never loaded.
+                    ' Both tabs are saved. The diagnostics save skips the configuration if it
+                    ' was never loaded.
                     SaveButtonClick(Me, EventArgs.Empty)
                     SaveDiagnosticsButtonClick(Me, EventArgs.Empty)
                     e.Cancel = False
@@ -128,7 +130,7 @@ Public Class ConfigureAutoUpdater
         If tabMain.SelectedTab Is tabpgAutoUpdaterConfiguration AndAlso _AutoUpdaterConfiguration Is Nothing Then
             _AutoUpdaterConfiguration = New AutoUpdaterConfiguration()
             BindConfigurationValues()
-            _DirtyFlag = False
+            _ConfigurationDirtyFlag = False
         End If
     End Sub
 
@@ -184,7 +186,9 @@ Public Class ConfigureAutoUpdater
             DirectCast(_DataBindingSrc(lbServerURIs.SelectedIndex), MilerelServerDefinition).Association = Dlg.Association
             DirectCast(_DataBindingSrc(lbServerURIs.SelectedIndex), MilerelServerDefinition).DefaultServerEntry = Dlg.DefaultServerEntry
             ' Make sure the "default server" properties get maintained.
-            _MilerelServers.SetDefaultServerDefinition(DirectCast(_DataBindingSrc(lbServerURIs.SelectedIndex), MilerelServerDefinition))
+            If Dlg.DefaultServerEntry Then
+                _MilerelServers.SetDefaultServerDefinition(DirectCast(_DataBindingSrc(lbServerURIs.SelectedIndex), MilerelServerDefinition))
+            End If
             _DataBindingSrc.CurrencyManager.Refresh()
             _DirtyFlag = True
         End If
@@ -229,12 +233,12 @@ Public Class ConfigureAutoUpdater
         ' flag is set even if the same path is chosen, because TextChanged would not fire then.
         If FolderPath.Length > 0 Then
             txtDownloadRootPath.Text = FolderPath
-            _DirtyFlag = True
+            _ConfigurationDirtyFlag = True
         End If
     End Sub
 
     Private Sub DataValueChanged(sender As Object, e As EventArgs)
-        _DirtyFlag = True
+        _ConfigurationDirtyFlag = True
     End Sub
 
     Private Sub SaveDiagnosticsButtonClick(sender As Object, e As EventArgs) Handles btnSaveDiagnostics.Click
@@ -247,7 +251,7 @@ Public Class ConfigureAutoUpdater
                 Me.Cursor = Cursors.WaitCursor
                 _AutoUpdaterConfiguration.Save()
             End If
-            _DirtyFlag = False
+            _ConfigurationDirtyFlag = False
         Finally
             Me.Cursor = Cursor
         End Try
@@ -261,6 +265,7 @@ Public Class ConfigureAutoUpdater
 
         FolderBrowserDialog1.ShowNewFolderButton = True
         FolderBrowserDialog1.Description = Description
+        FolderBrowserDialog1.SelectedPath = InitialPath
 
         If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then
             Return FolderBrowserDialog1.SelectedPath
@@ -281,6 +286,6 @@ Public Class ConfigureAutoUpdater
             numImageDisplayTime.DataBindings.Add("Value", _AutoUpdaterConfiguration, "ProductBrandingImageDisplayTime")
             chkProductBrandingEnabled.DataBindings.Add("Checked", _AutoUpdaterConfiguration, "ProductBrandingEnabled")
         End With
-        _DirtyFlag = False
+        _ConfigurationDirtyFlag = False
     End Sub
 End Class

@@ -12,6 +12,7 @@ Partial Public Class DownloadInProgressPanel
         If Me._ResourceDownloadModel IsNot Nothing Then
             Throw New NotSupportedException()
         End If
+        Me._ResourceDownloadModel = model
 
         ' This matches the designer's initial label text, shown until the first file name arrives.
         model.CurrentlyDownloadedResourceName.Value = "Composing the list of files..."

@@ -177,7 +177,7 @@ Public Class MilerelServerDefinition
         End Get
         Set(ByVal value As String)
             _ApplicationType = value
-            RaiseEvent PropertyChanged(Me, New System.ComponentModel.PropertyChangedEventArgs("Platform"))
+            RaiseEvent PropertyChanged(Me, New System.ComponentModel.PropertyChangedEventArgs("ApplicationType"))
         End Set
     End Property
 
@@ -216,9 +216,9 @@ Public Class MilerelServerDefinition
     Public Overrides Function ToString() As String
         'Default Formatting
         If _DefaultServerEntry Then
-            Return String.Format("{3} -- {0}://{1}:{2} - {4}", _Protocol.ToLower(), _ServerName.ToLower(), _PortNumber.ToString(), _FriendlyName.ToString(), "[DEFAULT]")
+            Return String.Format("{3} -- {0}://{1}:{2} - {4}", LCase(_Protocol), LCase(_ServerName), _PortNumber.ToString(), _FriendlyName, "[DEFAULT]")
         Else
-            Return String.Format("{3} -- {0}://{1}:{2}", _Protocol.ToLower(), _ServerName.ToLower(), _PortNumber.ToString(), _FriendlyName.ToString(), "[DEFAULT]")
+            Return String.Format("{3} -- {0}://{1}:{2}", LCase(_Protocol), LCase(_ServerName), _PortNumber.ToString(), _FriendlyName, "[DEFAULT]")
         End If
     End Function
 #End Region
@@ -415,7 +415,7 @@ Public Class MilerelServerDefinitions
                 End If
             End If
         Next
-
+        Return List.IndexOf(NewDefaultItem)
     End Function
 #End Region
 

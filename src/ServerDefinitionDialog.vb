@@ -164,6 +164,7 @@ Public Class ServerDefinitionDialog
         Dim PingDialog As New PingServerDialog(Me.txtServerName.Text)
         PingDialog.StartPosition = FormStartPosition.CenterParent
         PingDialog.ShowDialog()
+        PingDialog.Dispose()
     End Sub
 #End Region
 End Class

@@ -28,18 +28,31 @@ Public Class StartWithoutSwitchesTests
     Inherits ProgramTest
 
     <Fact>
-    Public Sub NoSavedServerOpensTheApplicationServersTab()
+    Public Sub NoSavedServerOpensTheApplicationServersTabThenTheUpdaterForTheServerSavedThere()
         Dim selectedTab As String = Nothing
-        Dim shown As Func(Of Boolean) = Ui.WhenShown(Of ConfigureAutoUpdater)(
-            Sub(configure)
-                selectedTab = Ui.Find(Of TabControl)(configure, "tabMain").SelectedTab.Name
-                configure.Close()
-            End Sub)
+        Dim selection As Boolean = False
+        Using server As New StandInServer(Me.ExampleData)
+            Dim shown As Func(Of Boolean) = Ui.WhenShown(Of ConfigureAutoUpdater)(
+                Sub(configure)
+                    selectedTab = Ui.Find(Of TabControl)(configure, "tabMain").SelectedTab.Name
+                    ConfigurationTests.FillServer("localhost", server.Port, "Stand-in")
+                    Ui.Press(configure, Keys.Control Or Keys.N)
+                    Ui.Press(configure, Keys.Control Or Keys.S)
+                    configure.Close()
+                End Sub)
+            Ui.WhenShown(Of AutoUpdater)(
+                Sub(updater)
+                    Ui.WaitUntil(Function() TypeOf updater.CurrentControl Is SelectEnvironmentPanel)
+                    selection = True
+                    updater.Close()
+                End Sub)
 
-        Call New AutomaticUpdates().Start(New String() {})
+            Call New AutomaticUpdates().Start(New String() {})
 
-        Assert.True(shown())
+            Assert.True(shown())
+        End Using
         Assert.Equal("tabpgAppServers", selectedTab)
+        Assert.True(selection)
     End Sub
 
     <Fact>

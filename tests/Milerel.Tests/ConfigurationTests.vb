@@ -6,7 +6,7 @@ Imports TIMSS.Network.Diagnostics
 Public Class ConfigurationTests
     Inherits ProgramTest
 
-    Private Shared Function FillServer(serverName As String, port As Integer, friendlyName As String) As Func(Of Boolean)
+    Friend Shared Function FillServer(serverName As String, port As Integer, friendlyName As String) As Func(Of Boolean)
         Return Ui.WhenShown(Of ServerDefinitionDialog)(
             Sub(dialog)
                 dialog.ServerName = serverName
@@ -54,12 +54,14 @@ Public Class ConfigurationTests
         servers.Add(New MilerelServerDefinition("tcp", "alpha", 39081, "Alpha", "A", "T", True))
         servers.Add(New MilerelServerDefinition("tcp", "beta", 39081, "Beta", "A", "T", False))
         servers.Save()
+        Dim edited As String = Nothing
         Dim shown As Func(Of Boolean) = Ui.WhenShown(Of ConfigureAutoUpdater)(
             Sub(configure)
                 Dim list As ListBox = Ui.Find(Of ListBox)(configure, "lbServerURIs")
                 list.SelectedIndex = 1
                 FillServer("beta", 39082, "Beta renamed")
                 Ui.Press(configure, Keys.Enter)
+                edited = list.GetItemText(list.Items(0))
                 list.SelectedIndex = 1
                 Ui.Raise(list, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 10, 20, 0))
                 list.ContextMenuStrip.Show(list, 10, 20)
@@ -71,6 +73,7 @@ Public Class ConfigurationTests
         Call New AutomaticUpdates().Start(New String() {"/configure"})
 
         Assert.True(shown())
+        Assert.Equal("Alpha -- tcp://alpha:39081 - [DEFAULT]", edited)
         Dim saved As New MilerelServerDefinitions
         saved.Load()
         Assert.Equal("Alpha -- tcp://alpha:39081", saved(0).ToString())
@@ -92,6 +95,9 @@ Public Class ConfigurationTests
                 answer = Ui.AnswerMessageBox("Yes")
                 Ui.Press(configure, Keys.Delete)
                 questions.Add(answer())
+                ' Neither the first visit to the configuration tab nor its Save forgets the deletion.
+                Ui.Find(Of TabControl)(configure, "tabMain").SelectedIndex = 1
+                Ui.Find(Of Button)(configure, "btnSaveDiagnostics").PerformClick()
                 answer = Ui.AnswerMessageBox("Yes")
                 Ui.Press(configure, Keys.Escape)
                 questions.Add(answer())
@@ -112,6 +118,7 @@ Public Class ConfigurationTests
             "<configuration><appSettings><add key=""Diagnostics.MailServer"" value=""smtp.example.test"" /><add key=""Diagnostics.MailTo"" value="""" />" &
             "<add key=""InstallPathRoot"" value="""" /></appSettings></configuration>")
         Dim mailServer As String = Nothing
+        Dim question As String = Nothing
         Dim shown As Func(Of Boolean) = Ui.WhenShown(Of ConfigureAutoUpdater)(
             Sub(configure)
                 Ui.Find(Of TabControl)(configure, "tabMain").SelectedIndex = 1
@@ -122,6 +129,11 @@ Public Class ConfigurationTests
                 save.Focus()
                 ' Browse sets the path the same way, without the box ever having the focus.
                 Ui.Find(Of TextBox)(configure, "txtDownloadRootPath").Text = "/srv/milerel"
+                ' Ctrl+S saves the server list only, so closing still asks.
+                Dim answer As Func(Of String) = Ui.AnswerMessageBox("Cancel")
+                Ui.Press(configure, Keys.Control Or Keys.S)
+                configure.Close()
+                question = answer()
                 save.PerformClick()
                 configure.Close()
             End Sub)
@@ -130,6 +142,7 @@ Public Class ConfigurationTests
 
         Assert.True(shown())
         Assert.Equal("smtp.example.test", mailServer)
+        Assert.Equal("Save Changes?", question)
         Dim saved As String = File.ReadAllText("Milerel.exe.config")
         Assert.Contains("key=""Diagnostics.MailTo"" value=""support@example.test""", saved)
         Assert.Contains("key=""InstallPathRoot"" value=""/srv/milerel""", saved)

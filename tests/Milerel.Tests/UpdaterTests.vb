@@ -264,6 +264,13 @@ Public Class UpdaterTests
 
             Assert.True(watcher.Failure Is Nothing, $"{watcher.Failure}{vbLf}{String.Join(vbLf, server.Output)}")
             Assert.Equal("Platform 7.0.0.0".Length, CInt(driver.ResourceDownloadModel.CurrentlyDownloaded.Value))
+
+            ' The install directory lies below the storage root, and what landed there is not fetched again.
+            watcher.Completed = False
+            driver.OnInstallationInfoDownloaded(driver.InstallationInfoDownloadingModel, Nothing)
+            Ui.WaitUntil(Function() watcher.Completed)
+
+            Assert.Empty(DirectCast(driver.ResourceDownloadModel.ResourceNames.Value, String()))
         End Using
     End Sub
 End Class

@@ -156,7 +156,7 @@ Namespace AutoUpdating.Models
       rowInstallation = DirectCast(dataset.DataTable_AppInstance.Rows(0), DataSet_Installation.DataTable_AppInstanceRow)
 
       Dim resourcesToDownload As IDictionary(Of String, IResourceDescriptor)
-      Dim snapshotDescriptor_Destination As New SnapshotDescriptor(String.Empty)
+      Dim snapshotDescriptor_Destination As SnapshotDescriptor = Me.SnapshotDescriptor
       ' Only resources reported as mismatching are fetched. If every resource matches, this is
       ' empty, and an empty request is still sent; its response completes the run.
       resourcesToDownload = Me.InstallationInfoDownloadingModel.ResourceDiscoveryStrategy.ListMismatchingAlwaysDeliveredResources(snapshotDescriptor_Destination, listOfAlwaysDeliveredResources)

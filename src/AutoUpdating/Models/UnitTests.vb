@@ -58,10 +58,11 @@ Namespace AutoUpdating.Models
     End Sub
 
     ''' <summary>
-    ''' Runs on failure too. Exception is then set and DataSet_Installation.Value was never
-    ''' assigned.
+    ''' Runs on failure too. Exception is then set, DataSet_Installation.Value was never
+    ''' assigned, and nothing is downloaded.
     ''' </summary>
     Public Sub OnInstallationInfoDownloaded(installationInfoDownloadingModel As InstallationInfoDownloadingModel, Exception As Exception)
+      If Exception IsNot Nothing Then Exit Sub
       Dim appSelectionModel As New ApplicationInstanceSelectionModel(DirectCast(installationInfoDownloadingModel.DataSet_Installation.Value, DataSet_Installation))
       appSelectionModel.CleanGet.Value = CObj(False)
       appSelectionModel.EnableEncryption.Value = CObj(False)
