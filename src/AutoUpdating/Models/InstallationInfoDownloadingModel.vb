@@ -76,7 +76,6 @@ Namespace AutoUpdating.Models
     ''' must check it before reading DataSet_Installation.
     ''' </summary>
     Private Sub FinishDownloadingInstallationInfo(message As IMessage, responseProvider As IMessageProvider)
-      Dim exception_ As Exception = Nothing
       Dim response As ApplicationListResponse
       Try
         ' A failed request or a response of another type ends up in the Catch below.
@@ -88,9 +87,8 @@ Namespace AutoUpdating.Models
         ' failure and the event is raised a second time with that exception.
         Me.OnInstallationInfoDownloaded.Raise(Me, Nothing)
       Catch ex As Exception
-        exception_ = ex
-        DiagnosticsServices.DiagnosticsLogging.Fatal(DiagnosticsEventCategory.Configuration, exception_, "Cannot download the list of environments available to the user.")
-        Me.OnInstallationInfoDownloaded.Raise(Me, exception_)
+        DiagnosticsServices.DiagnosticsLogging.Fatal(DiagnosticsEventCategory.Configuration, ex, "Cannot download the list of environments available to the user.")
+        Me.OnInstallationInfoDownloaded.Raise(Me, ex)
       End Try
     End Sub
   End Class

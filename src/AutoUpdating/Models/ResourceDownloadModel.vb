@@ -156,14 +156,13 @@ Namespace AutoUpdating.Models
       rowInstallation = DirectCast(dataset.DataTable_AppInstance.Rows(0), DataSet_Installation.DataTable_AppInstanceRow)
 
       Dim resourcesToDownload As IDictionary(Of String, IResourceDescriptor)
-      Dim snapshotDescriptor_Destination As SnapshotDescriptor = Me.SnapshotDescriptor
       ' Only resources reported as mismatching are fetched. If every resource matches, this is
       ' empty, and an empty request is still sent; its response completes the run.
-      resourcesToDownload = Me.InstallationInfoDownloadingModel.ResourceDiscoveryStrategy.ListMismatchingAlwaysDeliveredResources(snapshotDescriptor_Destination, listOfAlwaysDeliveredResources)
+      resourcesToDownload = Me.InstallationInfoDownloadingModel.ResourceDiscoveryStrategy.ListMismatchingAlwaysDeliveredResources(Me.SnapshotDescriptor, listOfAlwaysDeliveredResources)
       ' Counters are reset before the first request because handlers read progress from them and
       ' the model can be reused.
-      Me.CurrentlyDownloaded.Value = CObj(0)
-      Me.CurrentlyDownloadedResourceIndex.Value = CObj(0)
+      Me.CurrentlyDownloaded.Value = 0
+      Me.CurrentlyDownloadedResourceIndex.Value = 0
 
       Dim totalSize As Integer = 0
 
@@ -173,13 +172,13 @@ Namespace AutoUpdating.Models
         ' which ends the run as a failure.
         totalSize = CInt(totalSize + resourceDescriptor.Value.ExpectedSize)
       Next
-      Me.TotalSizeToDownload.Value = CObj(totalSize)
+      Me.TotalSizeToDownload.Value = totalSize
       Me._ResourcesToDownload = resourcesToDownload
 
       Dim resourceNames As String()
       ' The key order is fixed once in this array. Progress indexes point into it, so
       ' ResourcesToDownload must not change during a run.
-      resourceNames = DirectCast(Array.CreateInstance(GetType(String), resourcesToDownload.Count), String())
+      resourceNames = New String(resourcesToDownload.Count - 1) {}
       resourcesToDownload.Keys.CopyTo(resourceNames, 0)
       Me.ResourceNames.Value = resourceNames
 
@@ -207,7 +206,7 @@ Namespace AutoUpdating.Models
         Dim descriptor As IResourceDescriptor = Me.ResourcesToDownload(name)
         resourcesChunk.Add(descriptor)
         ' Shows the last name added to the chunk before sending, not the file being unpacked.
-        Me.CurrentlyDownloadedResourceName.Value = CObj(resourceNames(startWithIndex))
+        Me.CurrentlyDownloadedResourceName.Value = resourceNames(startWithIndex)
         currentSize = CInt(currentSize + descriptor.ExpectedSize)
         startWithIndex += 1
       End While
@@ -218,7 +217,7 @@ Namespace AutoUpdating.Models
 
       ' Index of the first resource of the next chunk. OnNextPortionDownloaded resumes from it, so
       ' only one request may be in flight.
-      Me.CurrentlyDownloadedResourceIndex.Value = CObj(startWithIndex)
+      Me.CurrentlyDownloadedResourceIndex.Value = startWithIndex
       Me.Server.ProcessAsync(request, New TimssAsynchronousResponseHandlerWrapper(AddressOf Me.OnNextPortionDownloaded))
     End Sub
 
@@ -240,7 +239,7 @@ Namespace AutoUpdating.Models
           downloadSize = CInt(downloadSize + resourceDescriptor.ExpectedSize)
         Next
 
-        Me.CurrentlyDownloaded.Value = CObj(CInt(Me.CurrentlyDownloaded.Value) + downloadSize)
+        Me.CurrentlyDownloaded.Value = CInt(Me.CurrentlyDownloaded.Value) + downloadSize
 
         Dim resourceNames As String() = DirectCast(Me.ResourceNames.Value, String())
         Dim startWithIndex As Integer = CInt(Me.CurrentlyDownloadedResourceIndex.Value)
@@ -260,7 +259,7 @@ Namespace AutoUpdating.Models
     ''' </summary>
     Private Sub DownloadCompletedUnsuccessfully(exception As Exception)
       DiagnosticsServices.DiagnosticsLogging.Error(TIMSS.Diagnostics.DiagnosticsEventCategory.Configuration, exception, "Resource download has resulted in an exception.")
-      Me.CurrentlyDownloaded.Value = CObj(0)
+      Me.CurrentlyDownloaded.Value = 0
       Me.OnDownloadCompleted.Raise(exception)
     End Sub
     Private Sub DownloadCompletedSuccessfully()
@@ -268,7 +267,7 @@ Namespace AutoUpdating.Models
       ' A run with nothing to fetch has a total of 0, which is raised to 100 so progress reads 100
       ' of 100 instead of 0 of 0.
       If CInt(Me.TotalSizeToDownload.Value) <= 0 Then
-        Me.TotalSizeToDownload.Value = CObj(100)
+        Me.TotalSizeToDownload.Value = 100
       End If
       Me.CurrentlyDownloaded.Value = Me.TotalSizeToDownload.Value
       ' Handlers take a single exception argument, which is Nothing here.

@@ -64,13 +64,12 @@ Namespace AutoUpdating.Models
     Public Sub OnInstallationInfoDownloaded(installationInfoDownloadingModel As InstallationInfoDownloadingModel, Exception As Exception)
       If Exception IsNot Nothing Then Exit Sub
       Dim appSelectionModel As New ApplicationInstanceSelectionModel(DirectCast(installationInfoDownloadingModel.DataSet_Installation.Value, DataSet_Installation))
-      appSelectionModel.CleanGet.Value = CObj(False)
-      appSelectionModel.EnableEncryption.Value = CObj(False)
-      appSelectionModel.DatabaseName.Value = CStr("Base Development")
-      appSelectionModel.EnvironmentName.Value = CStr("Environment1")
-      appSelectionModel.InstallDirectory.Value = CStr("C:\AutoUpdater\ClientRoot\7.0.0.0\Platform")
-      appSelectionModel.VersionName.Value = CStr("7.0.0.0")
-      appSelectionModel.VersionName.Value = CStr("7.0.0.0")
+      appSelectionModel.CleanGet.Value = False
+      appSelectionModel.EnableEncryption.Value = False
+      appSelectionModel.DatabaseName.Value = "Base Development"
+      appSelectionModel.EnvironmentName.Value = "Environment1"
+      appSelectionModel.InstallDirectory.Value = "C:\AutoUpdater\ClientRoot\7.0.0.0\Platform"
+      appSelectionModel.VersionName.Value = "7.0.0.0"
       ' Subscribes before the download starts so that a fast completion is not missed. This name
       ' string must also match a method below.
       Me.ResourceDownloadModel.OnDownloadCompleted.Add(Me, "OnAlwaysDeliveredResourceListDownloaded")

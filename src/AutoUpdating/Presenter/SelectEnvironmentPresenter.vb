@@ -93,7 +93,7 @@ Namespace AutoUpdating.Presenter
                 ' row matches, (0) throws on the empty array, and the catch leaves the previous
                 ' description in place. The same happens when Value is Nothing.
                 datarow = Me.ApplicationInstanceSelectionModel.DataSet_Installation.DataTable_Environment.Select("EnvironmentName = '" + model.Value.ToString().Replace("'", "''") + "'")(0)
-                Me.ApplicationInstanceSelectionModel.EnvironmentDescription.Value = GeneralUtilityFunctions.DbValueToString(CType(datarow, System.Data.DataRow)("EnvironmentDescription"))
+                Me.ApplicationInstanceSelectionModel.EnvironmentDescription.Value = GeneralUtilityFunctions.DbValueToString(datarow("EnvironmentDescription"))
             Catch ex As Exception
 
 
@@ -105,7 +105,7 @@ Namespace AutoUpdating.Presenter
                 ' This is the same lookup as for environments. An unknown or Nothing version keeps
                 ' the previous description.
                 datarow = Me.ApplicationInstanceSelectionModel.DataSet_Installation.DataTable_Version.Select("VersionName = '" + model.Value.ToString().Replace("'", "''") + "'")(0)
-                Me.ApplicationInstanceSelectionModel.VersionDescription.Value = GeneralUtilityFunctions.DbValueToString(CType(datarow, System.Data.DataRow)("VersionDescription"))
+                Me.ApplicationInstanceSelectionModel.VersionDescription.Value = GeneralUtilityFunctions.DbValueToString(datarow("VersionDescription"))
             Catch ex As Exception
 
 
@@ -117,7 +117,7 @@ Namespace AutoUpdating.Presenter
                 ' No control in this presenter shows DatabaseDescription; it is only kept on the
                 ' model.
                 datarow = Me.ApplicationInstanceSelectionModel.DataSet_Installation.DataTable_Database.Select("DatabaseName = '" + model.Value.ToString().Replace("'", "''") + "'")(0)
-                Me.ApplicationInstanceSelectionModel.DatabaseDescription.Value = GeneralUtilityFunctions.DbValueToString(CType(datarow, System.Data.DataRow)("DatabaseDescription"))
+                Me.ApplicationInstanceSelectionModel.DatabaseDescription.Value = GeneralUtilityFunctions.DbValueToString(datarow("DatabaseDescription"))
             Catch ex As Exception
 
 
