@@ -171,7 +171,7 @@ Public Class AutoUpdater
         Try
             ' The bitmap is read from the executable's folder. When it is Nothing, the designer
             ' logo stays. Nothing is caught here, so an exception leaves the constructor.
-            Custom_Bitmap = Utilities.LoadImageFromFile(AppDomain.CurrentDomain.BaseDirectory, C_CUSTOM_BANNER_GRAPHIC_NAME)
+            Custom_Bitmap = Utilities.LoadImageFromFile(AppDomain.CurrentDomain.BaseDirectory, FileName)
 
             If Custom_Bitmap IsNot Nothing Then
                 PictureBox_Logo.BackgroundImage = Custom_Bitmap
@@ -366,7 +366,7 @@ Public Class AutoUpdater
             SelectEnvironmentPanel.SetModel(ApplicationInstanceSelectionModel)
 
             _SelectEnvironmentPresenter = New SelectEnvironmentPresenter(InstallationInfoDownloadingModel)
-            AddHandler _SelectEnvironmentPresenter.CleanGetChanged, New SelectEnvironmentPresenter.CleanGetChangedEventHandler(AddressOf OnCleanGetChanged)
+            AddHandler _SelectEnvironmentPresenter.CleanGetChanged, AddressOf OnCleanGetChanged
             SelectEnvironmentPresenter.SetModel(ApplicationInstanceSelectionModel)
 
             SelectEnvironmentPresenter.SetView(SelectEnvironmentPanel)
@@ -503,7 +503,7 @@ Public Class AutoUpdater
             ' install path.
             MilerelLauncherParameters.WorkingDirectory = ApplicationInstanceSelectionModel.InstallDirectory.Value
 
-            Dim MilerelLauncherProcess = System.Diagnostics.Process.Start(MilerelLauncherParameters)
+            System.Diagnostics.Process.Start(MilerelLauncherParameters)
 
             ' The launcher does not wait for the started process, so it closes as soon as
             ' Process.Start returns.

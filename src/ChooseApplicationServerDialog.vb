@@ -55,7 +55,7 @@ Public Class ChooseApplicationServerDialog
         Try
 
             'This will be a banner of some sort.  This may be adjusted by your client to something more applicable...
-            Bannerimage = DirectCast(TIMSS.Common.Utilities.LoadImageFromFile(AppDomain.CurrentDomain.BaseDirectory, C_CUSTOM_BANNER_GRAPHIC_NAME), Drawing.Bitmap)
+            Bannerimage = DirectCast(TIMSS.Common.Utilities.LoadImageFromFile(AppDomain.CurrentDomain.BaseDirectory, FileName), Drawing.Bitmap)
             ' With no banner file, the logo box keeps its designer look.
             If Bannerimage IsNot Nothing Then
                 Me.PictureBox_Logo.BackgroundImage = Bannerimage

@@ -275,17 +275,15 @@ Public Class ConfigureAutoUpdater
     End Function
 
     Private Sub BindConfigurationValues()
-        With _AutoUpdaterConfiguration
-            txtSMTPServer.DataBindings.Add("Text", _AutoUpdaterConfiguration, "DiagnosticsMailServer")
-            txtMailFrom.DataBindings.Add("Text", _AutoUpdaterConfiguration, "DiagnosticsMailFROM")
-            txtMailTo.DataBindings.Add("Text", _AutoUpdaterConfiguration, "DiagnosticsMailTO")
-            txtMailCC.DataBindings.Add("Text", _AutoUpdaterConfiguration, "DiagnosticsMailCC")
-            txtDownloadRootPath.DataBindings.Add("Text", _AutoUpdaterConfiguration, "InstallPathRoot", False, DataSourceUpdateMode.OnPropertyChanged)
-            txtProductBrandingURL.DataBindings.Add("Text", _AutoUpdaterConfiguration, "ProductBrandingURL")
-            ' The control accepts only 1 to 60 seconds, as set in the designer.
-            numImageDisplayTime.DataBindings.Add("Value", _AutoUpdaterConfiguration, "ProductBrandingImageDisplayTime")
-            chkProductBrandingEnabled.DataBindings.Add("Checked", _AutoUpdaterConfiguration, "ProductBrandingEnabled")
-        End With
+        txtSMTPServer.DataBindings.Add("Text", _AutoUpdaterConfiguration, "DiagnosticsMailServer")
+        txtMailFrom.DataBindings.Add("Text", _AutoUpdaterConfiguration, "DiagnosticsMailFROM")
+        txtMailTo.DataBindings.Add("Text", _AutoUpdaterConfiguration, "DiagnosticsMailTO")
+        txtMailCC.DataBindings.Add("Text", _AutoUpdaterConfiguration, "DiagnosticsMailCC")
+        txtDownloadRootPath.DataBindings.Add("Text", _AutoUpdaterConfiguration, "InstallPathRoot", False, DataSourceUpdateMode.OnPropertyChanged)
+        txtProductBrandingURL.DataBindings.Add("Text", _AutoUpdaterConfiguration, "ProductBrandingURL")
+        ' The control accepts only 1 to 60 seconds, as set in the designer.
+        numImageDisplayTime.DataBindings.Add("Value", _AutoUpdaterConfiguration, "ProductBrandingImageDisplayTime")
+        chkProductBrandingEnabled.DataBindings.Add("Checked", _AutoUpdaterConfiguration, "ProductBrandingEnabled")
         _ConfigurationDirtyFlag = False
     End Sub
 End Class

@@ -63,7 +63,7 @@ Public Class SelectEnvironmentPanel
     Public Sub SetModel(ByVal model As ApplicationInstanceSelectionModel)
         ' The model can be set only once. A second call throws rather than adding the environments
         ' and the handler again.
-        If Me._ApplicationInstanceSelectionModel Is Nothing = False Then Throw New NotSupportedException
+        If Me._ApplicationInstanceSelectionModel IsNot Nothing Then Throw New NotSupportedException
         Me._ApplicationInstanceSelectionModel = model
 
         ' Load the initial Environments
