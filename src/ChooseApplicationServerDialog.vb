@@ -32,12 +32,12 @@ Public Class ChooseApplicationServerDialog
         Me.cboAppServers.DisplayMember = "FriendlyName"
         Me.cboAppServers.ValueMember = "FullyQualifiedURI"
 
-        Dim psd As MilerelServerDefinition
+        Dim server As MilerelServerDefinition
 
-        For Each psd In Me._MilerelAppServers
-            If psd.DefaultServerEntry Then
+        For Each server In Me._MilerelAppServers
+            If server.DefaultServerEntry Then
                 ' If several entries are flagged as default, the last one wins.
-                Me.cboAppServers.SelectedValue = psd.FullyQualifiedURI
+                Me.cboAppServers.SelectedValue = server.FullyQualifiedURI
             End If
         Next
 

@@ -13,15 +13,15 @@ Namespace AutoUpdating.Presenter
   ''' </summary>
   Public Class DownloadInProgressPresenter
 
-    Private _textBox_FileNamePresenter As New ElementalControlTextPresenter
+    Private _label_FileNamePresenter As New ElementalControlTextPresenter
 
     Public Sub SetView(view As DownloadInProgressPanel)
-      ' textBox_FileName
-      Me._textBox_FileNamePresenter.View = view.Label_FileName
+      ' Label_FileName
+      Me._label_FileNamePresenter.View = view.Label_FileName
     End Sub
     Public Sub SetModel(model As ResourceDownloadModel)
-      ' textBox_FileName
-      Me._textBox_FileNamePresenter.Model = model.CurrentlyDownloadedResourceName
+      ' Label_FileName
+      Me._label_FileNamePresenter.Model = model.CurrentlyDownloadedResourceName
     End Sub
   End Class
 

@@ -44,7 +44,7 @@ Namespace AutoUpdating.Presenter
             Me._comboBox_VersionsPresenter.View = view.ComboBox_Versions
             Me._checkBox_CleanGetPresenter.View = view.CheckBox_CleanGet
             Me._textBox_EnvironmentDescriptionPresenter.View = view.TextBox_EnvironmentDescription
-            Me._textBox_InstallDirectoryPresenter.View = view.lblInstallPathRoot
+            Me._label_InstallDirectoryPresenter.View = view.lblInstallPathRoot
             Me._textBox_VersionDescriptionPresenter.View = view.TextBox_VersionDescription
         End Sub
 
@@ -54,7 +54,7 @@ Namespace AutoUpdating.Presenter
         Private ReadOnly _checkBox_CleanGetPresenter As New Core.ElementalControlTextPresenter
         Private ReadOnly _textBox_EnvironmentDescriptionPresenter As New Core.ElementalControlTextPresenter
         Private ReadOnly _textBox_VersionDescriptionPresenter As New Core.ElementalControlTextPresenter
-        Private ReadOnly _textBox_InstallDirectoryPresenter As New Core.ElementalControlTextPresenter
+        Private ReadOnly _label_InstallDirectoryPresenter As New Core.ElementalControlTextPresenter
         Private ReadOnly _comboBox_EnvironmentsPresenter As New Core.ComboBoxValuePresenter
         Private ReadOnly _comboBox_VersionsPresenter As New Core.ComboBoxValuePresenter
 
@@ -66,7 +66,7 @@ Namespace AutoUpdating.Presenter
             Me._comboBox_EnvironmentsPresenter.Model = model.EnvironmentName
             Me._comboBox_VersionsPresenter.Model = model.VersionName
             Me._textBox_EnvironmentDescriptionPresenter.Model = model.EnvironmentDescription
-            Me._textBox_InstallDirectoryPresenter.Model = model.InstallDirectory
+            Me._label_InstallDirectoryPresenter.Model = model.InstallDirectory
             Me._textBox_VersionDescriptionPresenter.Model = model.VersionDescription
             ' This is set before the change handlers are attached, so the hint does not trigger a
             ' lookup. It stays until an environment found in the table is chosen.
