@@ -3,34 +3,34 @@ Public Class CommandLineHelp
 #Region "Dialog Events"
 	Private Sub DialogLoad(sender As Object, e As EventArgs) Handles Me.Load
 		Dim Parameters(4) As String
-		Parameters(0) = "/applicationserver="
-		Parameters(1) = "/association="
-		Parameters(2) = "/applicationtype="
+		Parameters(0) = AutomaticUpdates.C_APPSERVERURI_COMMANDLINEPARAMETER
+		Parameters(1) = AutomaticUpdates.C_ASSOCIATION_COMMANDLINEPARAMETER
+		Parameters(2) = AutomaticUpdates.C_APPLICATIONTYPE_COMMANDLINEPARAMETER
 		Parameters(3) = Environment.NewLine
 
 		Dim OutputString As New Text.StringBuilder()
-		OutputString.AppendFormat("{0} or {1} [Show This Dialog]", "/help", "/?")
+		OutputString.AppendFormat("{0} or {1} [Show This Dialog]", AutomaticUpdates.C_HELP_1_COMMANDLINEPARAMETER, AutomaticUpdates.C_HELP_2_COMMANDLINEPARAMETER)
 		OutputString.Append(Environment.NewLine)
 
-		OutputString.AppendFormat("{0} [Force a Clean Get of Milerel]", "/cleanget")
+		OutputString.AppendFormat("{0} [Force a Clean Get of Milerel]", AutomaticUpdates.C_CLEAN_GET_COMMANDLINEPARAMETER)
 		OutputString.Append(Environment.NewLine)
 
-		OutputString.AppendFormat("{0} [Configure Auto Updater Settings]", "/configure")
+		OutputString.AppendFormat("{0} [Configure Auto Updater Settings]", AutomaticUpdates.C_CONFIGURE_COMMANDLINEPARAMETER)
 		OutputString.Append(Environment.NewLine)
 
-		OutputString.AppendFormat("{0} [Generate Assembly Manifest Files]", "/generatemanifest")
+		OutputString.AppendFormat("{0} [Generate Assembly Manifest Files]", AutomaticUpdates.C_GENERATEMANIFEST_COMMANDLINEPARAMETER)
 		OutputString.Append(Environment.NewLine)
 
-		OutputString.AppendFormat("{0} [Set Network Location To Search For Updates]", "/setnetworkupdatelocation")
+		OutputString.AppendFormat("{0} [Set Network Location To Search For Updates]", AutomaticUpdates.C_SETNETWORKUPDATELOCATION_COMMANDLINEPARAMETER)
 		OutputString.Append(Environment.NewLine)
 
-		OutputString.AppendFormat("{0} [Specify an Application Server To Connect To]", "/applicationserver=")
+		OutputString.AppendFormat("{0} [Specify an Application Server To Connect To]", AutomaticUpdates.C_APPSERVERURI_COMMANDLINEPARAMETER)
 		OutputString.Append(Environment.NewLine)
 
-		OutputString.AppendFormat("{0} [Specify an Association]", "/association=")
+		OutputString.AppendFormat("{0} [Specify an Association]", AutomaticUpdates.C_ASSOCIATION_COMMANDLINEPARAMETER)
 		OutputString.Append(Environment.NewLine)
 
-		OutputString.AppendFormat("{0} [Specify a Milerel Application Type]", "/applicationtype=")
+		OutputString.AppendFormat("{0} [Specify a Milerel Application Type]", AutomaticUpdates.C_APPLICATIONTYPE_COMMANDLINEPARAMETER)
 		OutputString.Append(Environment.NewLine)
 		OutputString.Append(Environment.NewLine)
 
